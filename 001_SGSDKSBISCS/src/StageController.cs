@@ -207,18 +207,15 @@ namespace SG_SDK_SBIS_CS
                             SerialPort1.WriteLine(Status);  //送信
                             System.Threading.Thread.Sleep(50);  // ここの値はスペックによって調整
                             buff = Get_Value(Module1.DeviceCount);  //受信処理
-                            // Reply entries map in order to the checked axes only, so the j-th
-                            // entry goes to the j-th checked axis. More checked axes than entries
-                            // throws, and the wait ends with false.
+                            // Each checked axis takes the reply entry of its own device. A
+                            // checked axis beyond the entries throws, and the wait ends with false.
                             splitstatus = buff.Split(',');  //パルス数なので配列[0]が位置のパルス数
                             int i;
-                            int j = 0;
                             for (i = 0; i <= 2; i++)
                             {
                                 if (Module1.pCheckBoxEnable[i].Checked)
                                 {
-                                    Module1.pLabel_Position[i].Text = splitstatus[j];
-                                    j += 1;
+                                    Module1.pLabel_Position[i].Text = splitstatus[i];
                                 }
                             }
                             System.Windows.Forms.Application.DoEvents();

@@ -181,12 +181,11 @@ Public Class StageController
                     StrRet = Get_Value(DeviceCount)
                     StrAry = StrRet.Split(","c)
                     Dim Count As Integer = 0
-                    ' Enabled boxes take reply fields in order. If more boxes are checked than
-                    ' DeviceCount, the index throws and Wait_Ready returns False.
+                    ' Each enabled box takes the reply field of its own device. A box checked
+                    ' beyond DeviceCount makes the index throw, and Wait_Ready returns False.
                     For i As Integer = 0 To 2
                         If (pCheckBoxEnable(i).Checked = True) Then
-                            pLabel_Position(i).Text = StrAry(Count)
-                            Count += 1
+                            pLabel_Position(i).Text = StrAry(i)
                         End If
                     Next i
                     System.Windows.Forms.Application.DoEvents()

@@ -456,7 +456,7 @@ namespace ZENVOVIK
                     }
 
                     // The enable string is turned into jog directions: each "1" becomes the chosen
-                    // sign and each "0" is removed, for example "101" with Dir true gives "++".
+                    // sign and each "0" is removed, for example "1,0,1" with Dir true gives "+,,+".
                     Select_Enable = Select_Enable.Replace("1", Ret_Str);
                     Select_Enable = Select_Enable.Replace("0", "");
 

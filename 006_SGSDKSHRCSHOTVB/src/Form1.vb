@@ -58,7 +58,7 @@ Public Class Form1
                             pLabel_speed(dwk).Text = sdiv(dwi)
                             dwi += 1
                         End If
-                    Else
+                    ElseIf Not (AxisCount = 0 OrElse AxisCount = 1 OrElse AxisCount = 3) Then
                         pLabel_speed(dwk).Text = sdiv(dwi)
                         dwi += 1
                     End If
