@@ -65,6 +65,7 @@ namespace StageStandIn
         Action pending;
         int master = -1, slave = -1;
         string link;
+        volatile bool closed;
 
         /// <param name="dialect">sbis, shrc-hit or shrc-shot</param>
         /// <param name="n">the SBIS device count (1 to 3) or the SHRC axis code (0 to 6)</param>
@@ -98,23 +99,24 @@ namespace StageStandIn
             new Thread(Serve) { IsBackground = true }.Start();
         }
 
+        /// <summary>Removes the link; the serving thread closes the pseudo-terminal once no program holds it.</summary>
         public void Dispose()
         {
+            closed = true;
             if (link != null) unlink(link);
-            int m = master;
-            master = -1;
             close(slave);
-            close(m);
         }
 
         void Serve()
         {
             var buffer = new byte[256];
             var line = new StringBuilder();
-            int fd = master;
-            while (master == fd)
+            // Only this thread uses the master side, and closes it, so no later pseudo-terminal
+            // that gets the same descriptor number is ever read here.
+            while (true)
             {
-                long got = (long)read(fd, buffer, (IntPtr)buffer.Length);
+                long got = (long)read(master, buffer, (IntPtr)buffer.Length);
+                if (closed) break;
                 if (got <= 0)
                 {
                     Thread.Sleep(10);
@@ -134,9 +136,10 @@ namespace StageStandIn
                     try { reply = Reply(command); }
                     catch (Exception) { reply = "NG"; }
                     byte[] bytes = Encoding.ASCII.GetBytes(reply + "\r\n");
-                    write(fd, bytes, (IntPtr)bytes.Length);
+                    write(master, bytes, (IntPtr)bytes.Length);
                 }
             }
+            close(master);
         }
 
         /// <summary>The reply lines to one command, joined by CR LF.</summary>

@@ -84,13 +84,20 @@ namespace CsTests
         /// </summary>
         public static int StartAndExit(string exe, params string[] shown)
         {
+            // Windows this test process closed may linger until it handles its messages.
+            Application.DoEvents();
             using var program = Process.Start(new ProcessStartInfo("mono", "\"" + exe + "\"") { UseShellExecute = false });
             try
             {
                 foreach (string name in shown)
-                    Assert.NotEqual("", Xdotool("search --sync --name ^" + name + "$"));
-                Xdotool("mousemove --window " + Xdotool("search --sync --name ^Exit$") + " 8 8 click 1");
-                return program.WaitForExit(20000) ? program.ExitCode : -1;
+                    Assert.NotEqual("", Xdotool("search --sync --onlyvisible --name ^" + name + "$"));
+                // A window that has just appeared may still move, so a click that missed is repeated.
+                for (int attempt = 0; attempt < 5; attempt++)
+                {
+                    Xdotool("mousemove --window " + Xdotool("search --sync --onlyvisible --name ^Exit$") + " 8 8 click 1");
+                    if (program.WaitForExit(3000)) return program.ExitCode;
+                }
+                return -1;
             }
             finally
             {
