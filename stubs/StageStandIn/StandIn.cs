@@ -72,7 +72,8 @@ namespace StageStandIn
         /// <param name="log">gets each command as it comes</param>
         public StandIn(string dialect, int n, TextWriter log)
         {
-            if (dialect == "sbis" ? n < 1 || n > 3 : dialect == "shrc-hit" || dialect == "shrc-shot" ? n < 0 || n > 6 : true)
+            bool known = dialect == "sbis" ? n >= 1 && n <= 3 : (dialect == "shrc-hit" || dialect == "shrc-shot") && n >= 0 && n <= 6;
+            if (!known)
                 throw new ArgumentException("unknown dialect or count: " + dialect + " " + n);
             this.dialect = dialect;
             this.n = n;
@@ -344,7 +345,7 @@ namespace StageStandIn
             return "NG";
         }
 
-        [DllImport("libc", SetLastError = true)] static extern int posix_openpt(int flags);
+        [DllImport("libc")] static extern int posix_openpt(int flags);
         [DllImport("libc")] static extern int grantpt(int fd);
         [DllImport("libc")] static extern int unlockpt(int fd);
         [DllImport("libc")] static extern IntPtr ptsname(int fd);
