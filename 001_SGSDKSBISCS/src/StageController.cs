@@ -24,6 +24,8 @@ namespace SG_SDK_SBIS_CS
             SerialPort1.StopBits = StopBits.One;
             SerialPort1.Handshake = Handshake.None;
             SerialPort1.NewLine = "\r\n";
+            // A reply that does not come within 3 s makes ReadLine throw, so the call fails.
+            SerialPort1.ReadTimeout = 3000;
         }
 
         /// <summary>

@@ -29,6 +29,8 @@ Public Class StageController
         ' WriteLine ends each command with CR LF, and ReadLine returns a reply only once CR LF
         ' arrives.
         SerialPort1.NewLine = vbCrLf
+        ' A reply that does not come within 3 s makes ReadLine throw, so the call fails.
+        SerialPort1.ReadTimeout = 3000
     End Sub
 
     'COM-Port Connect

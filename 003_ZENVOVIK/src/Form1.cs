@@ -119,8 +119,8 @@ namespace ZENVOVIK
 					GroupBox_1.Enabled = true;
 				}
 				
-				// Axis 3 panel is enabled when AxisCount is 2, 4 or 6.
-				if (!(Module1.AxisCount != 2 && Module1.AxisCount != 4 && Module1.AxisCount != 6) || Module1.AxisCount == 6)
+				// Axis 3 panel is enabled when AxisCount is 2, 4, 5 or 6.
+				if (!(Module1.AxisCount != 2 && Module1.AxisCount != 4 && Module1.AxisCount != 5) || Module1.AxisCount == 6)
 				{
 					Module1.pCheckBoxEnable[2].Enabled = true;
 					GroupBox_2.Enabled = true;

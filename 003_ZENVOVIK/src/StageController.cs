@@ -21,6 +21,8 @@ namespace ZENVOVIK
             SerialPort1.Handshake = Handshake.None;
             // Commands and replies are framed by CR LF, which WriteLine and ReadLine rely on.
             SerialPort1.NewLine = "\r\n";
+            // A reply that does not come within 3 s makes ReadLine throw, so the call fails.
+            SerialPort1.ReadTimeout = 3000;
         }
 
         public bool Connect()
@@ -58,7 +60,7 @@ namespace ZENVOVIK
                         throw new Exception();
                     }
 
-                    Wait_Ready();
+                    if (Wait_Ready() == false) { throw new Exception(); }
                 }
             }
             catch
@@ -208,7 +210,7 @@ namespace ZENVOVIK
                         }
 
                         // The loop ends only when all three axes report "0" or a stop request is
-                        // seen; there is no timeout.
+                        // seen, or a reply fails.
                         if (Cnt == 0)
                         {
                             return true;
@@ -300,7 +302,7 @@ namespace ZENVOVIK
 
                     Thread.Sleep(50);
 
-                    Wait_Ready();
+                    if (Wait_Ready() == false) { throw new Exception(); }
                 }
                 else { throw new Exception(); }
             }
@@ -347,7 +349,7 @@ namespace ZENVOVIK
 
                         Thread.Sleep(50);
 
-                        Wait_Ready();
+                        if (Wait_Ready() == false) { throw new Exception(); }
                     }
                     else { throw new Exception(); }
                 }
@@ -382,7 +384,7 @@ namespace ZENVOVIK
 
                     Thread.Sleep(50);
 
-                    Wait_Ready();
+                    if (Wait_Ready() == false) { throw new Exception(); }
                 }
                 else { throw new Exception(); }
             }
@@ -420,7 +422,7 @@ namespace ZENVOVIK
 
                     Thread.Sleep(50);
 
-                    Wait_Ready();
+                    if (Wait_Ready() == false) { throw new Exception(); }
                 }
                 else { throw new Exception(); }
             }
@@ -473,7 +475,7 @@ namespace ZENVOVIK
                         throw new Exception();
                     }
 
-                    Wait_Ready();
+                    if (Wait_Ready() == false) { throw new Exception(); }
                 }
                 else { throw new Exception(); }
             }
@@ -521,7 +523,7 @@ namespace ZENVOVIK
                         throw new Exception();
                     }
 
-                    Wait_Ready();
+                    if (Wait_Ready() == false) { throw new Exception(); }
                 }
                 else { throw new Exception(); }
             }
@@ -568,7 +570,7 @@ namespace ZENVOVIK
                         throw new Exception();
                     }
 
-                    Wait_Ready();
+                    if (Wait_Ready() == false) { throw new Exception(); }
                 }
                 else { throw new Exception(); }
             }

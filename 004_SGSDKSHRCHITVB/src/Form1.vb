@@ -52,7 +52,7 @@ Public Class Form1
                 GroupBox_1.Enabled = True
             End If
 
-            If AxisCount = 2 Or AxisCount = 4 Or AxisCount = 6 Or AxisCount = 6 Then
+            If AxisCount = 2 Or AxisCount = 4 Or AxisCount = 5 Or AxisCount = 6 Then
                 pCheckBoxEnable(2).Enabled = True
                 GroupBox_2.Enabled = True
             End If

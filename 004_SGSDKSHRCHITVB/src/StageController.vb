@@ -14,8 +14,9 @@ Public Class StageController
             .StopBits = StopBits.One
             .Handshake = Handshake.None
             ' WriteLine appends CR LF and ReadLine waits for it, so replies must end with CR LF.
-            ' No ReadTimeout is set, so ReadLine has no time limit.
+            ' A reply that does not come within 3 s makes ReadLine throw, so the call fails.
             .NewLine = vbCrLf
+            .ReadTimeout = 3000
         End With
     End Sub
 
@@ -45,7 +46,7 @@ Public Class StageController
                     Throw New Exception
                 End If
 
-                Wait_Ready()
+                If Not Wait_Ready() Then Throw New Exception
             End If
         Catch ex As Exception
             SerialPort1.Close()
@@ -256,7 +257,7 @@ Public Class StageController
                 End If
 
                 System.Threading.Thread.Sleep(50)
-                Wait_Ready()
+                If Not Wait_Ready() Then Throw New Exception
             Else
                 Throw New Exception
             End If
@@ -296,7 +297,7 @@ Public Class StageController
                 End If
 
                 System.Threading.Thread.Sleep(50)
-                Wait_Ready()
+                If Not Wait_Ready() Then Throw New Exception
             Else
                 Throw New Exception
             End If
@@ -324,7 +325,7 @@ Public Class StageController
                 End If
 
                 System.Threading.Thread.Sleep(50)
-                Wait_Ready()
+                If Not Wait_Ready() Then Throw New Exception
             Else
                 Throw New Exception
             End If
@@ -356,7 +357,7 @@ Public Class StageController
                 End If
 
                 System.Threading.Thread.Sleep(50)
-                Wait_Ready()
+                If Not Wait_Ready() Then Throw New Exception
             Else
                 Throw New Exception
             End If
@@ -397,7 +398,7 @@ Public Class StageController
                     Throw New Exception
                 End If
 
-                Wait_Ready()
+                If Not Wait_Ready() Then Throw New Exception
             Else
                 Throw New Exception
             End If
@@ -439,7 +440,7 @@ Public Class StageController
                     Throw New Exception
                 End If
 
-                Wait_Ready()
+                If Not Wait_Ready() Then Throw New Exception
             Else
                 Throw New Exception
             End If
@@ -479,7 +480,7 @@ Public Class StageController
                     Throw New Exception
                 End If
 
-                Wait_Ready()
+                If Not Wait_Ready() Then Throw New Exception
             Else
                 Throw New Exception
             End If

@@ -30,6 +30,8 @@ namespace SG_SDK_SHRC_SHOT_CS
             SerialPort1.StopBits = StopBits.One;
             SerialPort1.Handshake = Handshake.None;
             SerialPort1.NewLine = "\r\n";
+            // A reply that does not come within 3 s makes ReadLine throw, so the call fails.
+            SerialPort1.ReadTimeout = 3000;
         }
 
         public bool Connect()
@@ -55,8 +57,8 @@ namespace SG_SDK_SHRC_SHOT_CS
 
                     if (GetAxisCnt() == false)
                         throw new Exception();
-                    else
-                        Wait_Ready();
+                    else if (Wait_Ready() == false)
+                        throw new Exception();
                 }
             }
             catch
@@ -256,7 +258,8 @@ namespace SG_SDK_SHRC_SHOT_CS
                         throw new Exception();
                     Thread.Sleep(50);
 
-                    Wait_Ready();
+                    if (Wait_Ready() == false)
+                        throw new Exception();
                 }
                 else
                     throw new Exception();
@@ -296,7 +299,8 @@ namespace SG_SDK_SHRC_SHOT_CS
                             throw new Exception();
                         Thread.Sleep(50);
                         
-                        Wait_Ready();
+                        if (Wait_Ready() == false)
+                            throw new Exception();
                     }
                     else
                         throw new Exception();
@@ -328,7 +332,8 @@ namespace SG_SDK_SHRC_SHOT_CS
                         throw new Exception();
                     Thread.Sleep(50);
                     
-                    Wait_Ready();
+                    if (Wait_Ready() == false)
+                        throw new Exception();
                 }
                 else
                     throw new Exception();
@@ -357,7 +362,8 @@ namespace SG_SDK_SHRC_SHOT_CS
                         throw new Exception();
                     Thread.Sleep(50);
                     
-                    Wait_Ready();
+                    if (Wait_Ready() == false)
+                        throw new Exception();
                 }
                 else
                     throw new Exception();
@@ -415,7 +421,8 @@ namespace SG_SDK_SHRC_SHOT_CS
                         throw new Exception();
                     Thread.Sleep(50);
                     
-                    Wait_Ready();
+                    if (Wait_Ready() == false)
+                        throw new Exception();
                 }
                 else
                     throw new Exception();
@@ -442,7 +449,9 @@ namespace SG_SDK_SHRC_SHOT_CS
                     st2 = "";
                     // A sign is worked out for all three axes, but only checked axes are added to
                     // the command. For example, with only the first axis checked, values -124, 50
-                    // and 7 give "-P124".
+                    // and 7 give "-P124". The signs are dropped from a copy, so the caller's array
+                    // keeps its values.
+                    Value = (int[])Value.Clone();
                     for (i = 0; i <= 2; i++)
                     {
                         if (Value[i] < 0)
@@ -450,8 +459,6 @@ namespace SG_SDK_SHRC_SHOT_CS
                         else
                             sign[i] = "+";
 
-                        // This changes the caller's array: after the call, every element holds its
-                        // absolute value.
                         Value[i] = Math.Abs(Value[i]);
                         if (Module1.pCheckBoxEnable[i].Checked)
                             st2 = st2 + sign[i] + "P" + Value[i].ToString(); //문자열 연산의 결과 = ex) ""+"+"+"P"+"345" => "+P345"
@@ -479,7 +486,8 @@ namespace SG_SDK_SHRC_SHOT_CS
 
                     Thread.Sleep(50);
 
-                    Wait_Ready();
+                    if (Wait_Ready() == false)
+                        throw new Exception();
                 }
                 else
                     throw new Exception();
@@ -505,6 +513,8 @@ namespace SG_SDK_SHRC_SHOT_CS
                     // Abs Dir Value
                     st = "A:" + Module1.GetAxisEnable();
                     st2 = "";
+                    // As in Move, the caller's array keeps its values.
+                    Value = (int[])Value.Clone();
                     for (i = 0; i <= 2; i++)
                     {
                         if (Value[i] < 0)
@@ -512,8 +522,6 @@ namespace SG_SDK_SHRC_SHOT_CS
                         else
                             sign[i] = "+";
 
-                        // Same caller-array side effect as in Move: after the call, the values are
-                        // non-negative.
                         Value[i] = Math.Abs(Value[i]);
                         if (Module1.pCheckBoxEnable[i].Checked)
                             st2 = st2 + sign[i] + "P" + Value[i].ToString(); //문자열 연산의 결과 = ex) ""+"+"+"P"+"345" => "+P345"
@@ -540,7 +548,8 @@ namespace SG_SDK_SHRC_SHOT_CS
                         throw new Exception();
                     Thread.Sleep(50);
 
-                    Wait_Ready();
+                    if (Wait_Ready() == false)
+                        throw new Exception();
                 }
                 else
                     throw new Exception();

@@ -23,7 +23,7 @@ Public Class Form1
             If SHRC.Connect = False Then Throw New System.Exception
             Label_Comm.Text = "ON"
             ' Each AxisCount code enables a fixed set of axis panels: the first for 0, 3, 4 and 6,
-            ' the second for 1, 3, 5 and 6, the third for 2, 4 and 6.
+            ' the second for 1, 3, 5 and 6, the third for 2, 4, 5 and 6.
             If AxisCount = 0 OrElse AxisCount = 3 OrElse AxisCount = 4 OrElse AxisCount = 6 Then
                 pCheckBoxEnable(0).Enabled = True
                 GroupBox_0.Enabled = True
@@ -32,7 +32,7 @@ Public Class Form1
                 pCheckBoxEnable(1).Enabled = True
                 GroupBox_1.Enabled = True
             End If
-            If AxisCount = 2 OrElse AxisCount = 4 OrElse AxisCount = 6 OrElse AxisCount = 6 Then
+            If AxisCount = 2 OrElse AxisCount = 4 OrElse AxisCount = 5 OrElse AxisCount = 6 Then
                 pCheckBoxEnable(2).Enabled = True
                 GroupBox_2.Enabled = True
             End If

@@ -15,9 +15,10 @@ Public Class StageController
         SerialPort1.DataBits = 8
         SerialPort1.StopBits = StopBits.One
         SerialPort1.Handshake = Handshake.None
-        ' WriteLine appends CR LF to each command, and ReadLine returns text up to CR LF; with the
-        ' default infinite ReadTimeout, ReadLine blocks until the controller answers.
+        ' WriteLine appends CR LF to each command, and ReadLine returns text up to CR LF; a reply
+        ' that does not come within 3 s makes ReadLine throw, so the call fails.
         SerialPort1.NewLine = vbCrLf
+        SerialPort1.ReadTimeout = 3000
     End Sub
 
     Function Connect() As Boolean
@@ -37,7 +38,7 @@ Public Class StageController
                 s = tmp.Split(",")
                 If s(1) <> "SHRC-203" Then Throw New Exception
                 If GetAxisCnt() = False Then Throw New Exception
-                Wait_Ready()
+                If Wait_Ready() = False Then Throw New Exception
             End If
         Catch ex As Exception
             ' Any failure closes the port so the next Connect starts from a closed port and
@@ -101,8 +102,8 @@ Public Class StageController
     End Function
 
     ''' <summary>
-    ''' Polls status until the controller reports ready; there is no timeout, so it loops until an
-    ''' "R" status, a stop request or an exception.
+    ''' Polls status until the controller reports ready; it loops until an "R" status, a stop
+    ''' request or an exception, such as a reply that does not come.
     ''' </summary>
     Function Wait_Ready() As Boolean
         Dim rt As String = ""
@@ -196,7 +197,7 @@ Public Class StageController
                 If InStr(1, UCase(rt), "OK") = 0 Then Throw New Exception
 
                 Threading.Thread.Sleep(50)
-                Wait_Ready()
+                If Wait_Ready() = False Then Throw New Exception
             Else
                 Throw New Exception
             End If
@@ -223,7 +224,7 @@ Public Class StageController
                 If InStr(1, UCase(rt), "OK") = 0 Then Throw New Exception
 
                 Threading.Thread.Sleep(50)
-                Wait_Ready()
+                If Wait_Ready() = False Then Throw New Exception
             Else
                 Throw New Exception
             End If
@@ -245,7 +246,7 @@ Public Class StageController
                 If InStr(1, UCase(rt), "OK") = 0 Then Throw New Exception
 
                 Threading.Thread.Sleep(50)
-                Wait_Ready()
+                If Wait_Ready() = False Then Throw New Exception
             Else
                 Throw New Exception
             End If
@@ -266,7 +267,7 @@ Public Class StageController
                 If InStr(1, UCase(rt), "OK") = 0 Then Throw New Exception
 
                 Threading.Thread.Sleep(50)
-                Wait_Ready()
+                If Wait_Ready() = False Then Throw New Exception
             Else
                 Throw New Exception
             End If
@@ -309,7 +310,7 @@ Public Class StageController
                 rt = SerialPort1.ReadLine()
                 If InStr(1, UCase(rt), "OK") = 0 Then Throw New Exception
                 Threading.Thread.Sleep(50)
-                Wait_Ready()
+                If Wait_Ready() = False Then Throw New Exception
             Else
                 Throw New Exception
             End If
@@ -328,11 +329,11 @@ Public Class StageController
             If SerialPort1.IsOpen Then
                 cmd = "M:" & GetAxisEnable()
                 rt = ""
+                ' The signs are dropped from a copy, so the caller's array keeps its values.
+                Value = CType(Value.Clone(), Integer())
                 For i = 0 To 2
                     If Value(i) < 0 Then sigh(i) = "-" Else sigh(i) = "+"
-                    ' The array is passed by reference, so the caller's values are replaced by
-                    ' their absolute values; Integer.MinValue makes Math.Abs throw and the move
-                    ' returns False.
+                    ' Integer.MinValue makes Math.Abs throw and the move returns False.
                     Value(i) = Math.Abs(Value(i))
                     ' Disabled axes are left out: {-500, 200, 0} with only axes 1 and 2 enabled
                     ' gives "-P500+P200".
@@ -352,7 +353,7 @@ Public Class StageController
                 rt = SerialPort1.ReadLine()
                 If InStr(1, UCase(rt), "OK") = 0 Then Throw New Exception
                 Threading.Thread.Sleep(50)
-                Wait_Ready()
+                If Wait_Ready() = False Then Throw New Exception
             Else
                 Throw New Exception
             End If
@@ -370,6 +371,7 @@ Public Class StageController
             If SerialPort1.IsOpen Then
                 cmd = "A:" & GetAxisEnable()
                 rt = ""
+                Value = CType(Value.Clone(), Integer())
                 For i = 0 To 2
                     If Value(i) < 0 Then sigh(i) = "-" Else sigh(i) = "+"
                     Value(i) = Math.Abs(Value(i))
@@ -389,7 +391,7 @@ Public Class StageController
                 rt = SerialPort1.ReadLine()
                 If InStr(1, UCase(rt), "OK") = 0 Then Throw New Exception
                 Threading.Thread.Sleep(50)
-                Wait_Ready()
+                If Wait_Ready() = False Then Throw New Exception
             Else
                 Throw New Exception
             End If

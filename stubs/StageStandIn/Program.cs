@@ -16,7 +16,11 @@ namespace StageStandIn
             int n = args.Length > 2 ? int.Parse(args[2]) : args[0] == "sbis" ? 3 : 6;
             var standIn = new StandIn(args[0], n, Console.Out);
             standIn.Open(args[1]);
-            Console.WriteLine("stand-in " + args[0] + " " + n + " on " + args[1]);
+            Console.WriteLine("stand-in " + args[0] + " " + n + " on " + args[1] + " (type off or on to switch the controller)");
+            // An input line "off" switches the controller off, so that it answers nothing, and "on" switches it on again.
+            string line;
+            while ((line = Console.ReadLine()) != null)
+                if (line == "off" || line == "on") standIn.Off = line == "off";
             Thread.Sleep(Timeout.Infinite);
             return 0;
         }

@@ -67,6 +67,9 @@ namespace StageStandIn
         string link;
         volatile bool closed;
 
+        /// <summary>While true the controller is switched off: commands reach it and get no answer.</summary>
+        public bool Off { get; set; }
+
         /// <param name="dialect">sbis, shrc-hit or shrc-shot</param>
         /// <param name="n">the SBIS device count (1 to 3) or the SHRC axis code (0 to 6)</param>
         /// <param name="log">gets each command as it comes</param>
@@ -132,6 +135,7 @@ namespace StageStandIn
                     }
                     string command = line.ToString().TrimEnd('\r');
                     line.Clear();
+                    if (Off) continue;
                     log.WriteLine(command);
                     string reply;
                     try { reply = Reply(command); }

@@ -3,6 +3,7 @@ using System.Diagnostics;
 using System.IO;
 using System.Linq;
 using System.Reflection;
+using System.Threading.Tasks;
 using System.Windows.Forms;
 using StageStandIn;
 using Xunit;
@@ -30,6 +31,17 @@ namespace CsTests
 
         /// <summary>The commands the stand-in got so far, one a line.</summary>
         public string[] Commands => log.ToString().Split(new[] { Environment.NewLine }, StringSplitOptions.RemoveEmptyEntries);
+
+        /// <summary>Switches the controller off (it then answers nothing) or on.</summary>
+        public bool Off { set => standIn.Off = value; }
+
+        /// <summary>Makes a call on another thread and gives its result, failing the test if none comes in 10 s.</summary>
+        public static T Within10s<T>(Func<T> call)
+        {
+            var task = Task.Run(call);
+            Assert.True(task.Wait(10000), "no result in 10 s");
+            return task.Result;
+        }
 
         public void Dispose()
         {

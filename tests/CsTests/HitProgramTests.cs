@@ -77,6 +77,15 @@ namespace CsTests
         }
 
         [Fact]
+        public void Connect_to_a_controller_that_is_off_returns_false_within_the_read_timeout()
+        {
+            using var run = new StandInRun("shrc-hit", "COM4", 6) { Off = true };
+            var stage = new StageController();
+            Assert.False(StandInRun.Within10s(stage.Connect));
+            Assert.False(stage.SerialPort1.IsOpen);
+        }
+
+        [Fact]
         public void Set_sends_the_speed_to_each_checked_axis()
         {
             using var run = new StandInRun("shrc-hit", "COM4", 6);

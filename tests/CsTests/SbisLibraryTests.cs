@@ -58,6 +58,16 @@ namespace CsTests
         }
 
         [Fact]
+        public void Connect_to_a_controller_that_is_off_returns_false_within_the_read_timeout()
+        {
+            using var run = new StandInRun("sbis", "COM1", 3) { Off = true };
+            Fill(true, true, true);
+            var stage = new StageController();
+            Assert.False(StandInRun.Within10s(stage.Connect));
+            Assert.False(stage.SerialPort1.IsOpen);
+        }
+
+        [Fact]
         public void GetSpeed_shows_what_SetSpeed_set_on_the_checked_devices()
         {
             using var run = new StandInRun("sbis", "COM1", 3);

@@ -78,6 +78,41 @@ Public MustInherit Class FormJobTests
     End Sub
 
     <Fact>
+    Public Sub Connect_to_a_controller_that_is_off_returns_False_within_the_read_timeout()
+        Using run = FullStandIn()
+            run.Off = True
+            Dim stage = NewStageController()
+            Dim connecting = Task.Run(Function() CBool(stage.Connect()))
+            Assert.True(connecting.Wait(10000), "no result in 10 s")
+            Assert.False(connecting.Result)
+            Assert.False(stage.SerialPort1.IsOpen)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' Moves axis 1 by Relative, then Home, then Absolutely, switching the controller off while
+    ''' each one runs: each shows "Error".
+    ''' </summary>
+    Protected Sub Each_move_shows_Error_when_the_controller_goes_off_while_it_runs()
+        Using run = FullStandIn(), form = Connected()
+            Ui.Type(form, "TextBox_Dist_0", "100000")
+            Assert.Equal("Error", MessageWhenOffAfter500ms(run, form, "ButtonMove"))
+            Assert.Equal("Error", MessageWhenOffAfter500ms(run, form, "Button_Origin"))
+            Ui.Choose(form, "RadioButton_Abs")
+            Ui.Type(form, "TextBox_Dist_0", "-100000")
+            Assert.Equal("Error", MessageWhenOffAfter500ms(run, form, "ButtonMove"))
+        End Using
+    End Sub
+
+    Private Function MessageWhenOffAfter500ms(run As StandInRun, form As Form, name As String) As String
+        Using switch As New Threading.Timer(Sub(state) run.Off = True, Nothing, 500, Threading.Timeout.Infinite)
+            Dim message = Ui.ClickForMessage(form, name)
+            run.Off = False
+            Return message
+        End Using
+    End Function
+
+    <Fact>
     Public Sub Set_sends_the_speed_to_the_checked_axes()
         Using run = FullStandIn(), form = Connected()
             Ui.Check(form, "CheckBoxEnable_1", False)

@@ -24,6 +24,13 @@ Public NotInheritable Class StandInRun
         End Get
     End Property
 
+    ''' <summary>Switches the controller off (it then answers nothing) or on.</summary>
+    WriteOnly Property Off As Boolean
+        Set(value As Boolean)
+            controller.Off = value
+        End Set
+    End Property
+
     Sub Dispose() Implements IDisposable.Dispose
         Directory.SetCurrentDirectory(home)
         controller.Dispose()

@@ -25,6 +25,11 @@ Public Class HitProgramTests
     Protected Overrides ReadOnly Property RunAxis2 As String() = {"J:,+,"}
 
     <Fact>
+    Public Sub Relative_Home_and_Absolutely_show_Error_when_the_controller_goes_off_while_they_run()
+        Each_move_shows_Error_when_the_controller_goes_off_while_it_runs()
+    End Sub
+
+    <Fact>
     Public Sub Comm_with_axis_code_4_enables_axes_1_and_3_and_shows_their_speeds()
         Using run As New StandInRun("shrc-hit", "COM3", 4), form = Shown()
             For i = 0 To 2

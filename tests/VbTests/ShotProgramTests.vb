@@ -30,6 +30,11 @@ Public Class ShotProgramTests
     End Function
 
     <Fact>
+    Public Sub Relative_Home_and_Absolutely_show_Error_when_the_controller_goes_off_while_they_run()
+        Each_move_shows_Error_when_the_controller_goes_off_while_it_runs()
+    End Sub
+
+    <Fact>
     Public Sub Comm_without_axis_3_shows_ON_and_the_speeds_of_axes_1_and_2()
         Using run As New StandInRun("shrc-shot", "COM3", 3), form = Connected()
             Assert.Equal("S2000F20000R200", Ui.Text(form, "Label_Speed_1"))
