@@ -190,7 +190,6 @@ namespace CsTests
             using var run = new StandInRun("shrc-hit", "COM4", 6);
             using var form = Shown();
             var stage = new StageController();
-            stage.SerialPort1.ReadTimeout = 10000;
             Assert.True(stage.Connect());
             stage.SerialPort1.WriteLine("J:,+,");
             stage.SerialPort1.ReadLine();

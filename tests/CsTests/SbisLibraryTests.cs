@@ -24,7 +24,6 @@ namespace CsTests
         {
             Fill(boxes);
             var stage = new StageController();
-            stage.SerialPort1.ReadTimeout = 10000;
             Assert.True(stage.Connect());
             return stage;
         }

@@ -208,7 +208,6 @@ Public MustInherit Class FormJobTests
         Using run = FullStandIn(), form = Shown()
             Dim stage = NewStageController()
             Dim port As IO.Ports.SerialPort = stage.SerialPort1
-            port.ReadTimeout = 10000
             Assert.True(stage.Connect())
             For Each line In RunAxis2
                 port.WriteLine(line)
