@@ -15,9 +15,9 @@ Public Class Form1
     End Sub
 
     Private Sub Button_Comm_Click(sender As Object, e As EventArgs) Handles Button_Comm.Click
-        Dim fetchValue0 As String = ""
+        Dim Speed As String = ""
         Try
-            If 0 = SBIS.Connect Then
+            If SBIS.Connect = False Then
                 Throw New Exception
             Else
                 Label_Comm.Text = "ON"
@@ -42,17 +42,17 @@ Public Class Form1
                 End If
                 ' Axis numbers passed to the controller start at 1, while Pos and the labels start
                 ' at 0.
-                If 0 = SBIS.GetSpeed(Pos + 1, fetchValue0) Then
+                If SBIS.GetSpeed(Pos + 1, Speed) = False Then
                     Throw New Exception
                 End If
                 If 0 = Pos Then
-                    Label_Speed_0.Text = fetchValue0
+                    Label_Speed_0.Text = Speed
                 End If
                 If 1 = Pos Then
-                    Label_Speed_1.Text = fetchValue0
+                    Label_Speed_1.Text = Speed
                 End If
                 If 2 = Pos Then
-                    Label_Speed_2.Text = fetchValue0
+                    Label_Speed_2.Text = Speed
                 End If
             Next
             ' This is reached only after every speed read succeeds.
@@ -67,7 +67,7 @@ Public Class Form1
 
     Private Sub Button_Origin_Click(sender As Object, e As EventArgs) Handles Button_Origin.Click
         Try
-            If 0 = SBIS.ReturnOrigin Then
+            If SBIS.ReturnOrigin = False Then
                 Throw New Exception
             End If
         Catch ex As Exception
@@ -82,7 +82,7 @@ Public Class Form1
             Speed(0) = TextSpeed_S.Text
             Speed(1) = TextSpeed_F.Text
             Speed(2) = TextSpeed_R.Text
-            If 0 = SBIS.SetSpeed(Speed) Then
+            If SBIS.SetSpeed(Speed) = False Then
                 Throw New Exception
             End If
         Catch ex As Exception
@@ -92,7 +92,7 @@ Public Class Form1
 
     Private Sub Button_Stop_Click(sender As Object, e As EventArgs) Handles Button_Stop.Click
         Try
-            If 0 = SBIS.StopStage Then
+            If SBIS.StopStage = False Then
                 Throw New Exception
             End If
         Catch ex As Exception
@@ -102,7 +102,7 @@ Public Class Form1
 
     Private Sub Button_ReSet_Click(sender As Object, e As EventArgs) Handles Button_ReSet.Click
         Try
-            If 0 = SBIS.ResetPosition Then
+            If SBIS.ResetPosition = False Then
                 Throw New Exception
             End If
         Catch ex As Exception
@@ -121,22 +121,22 @@ Public Class Form1
                 Dist(2) = TextBox_Dist_2.Text
 
                 If RadioButton_Rel.Checked Then
-                    If 0 = SBIS.Move(Dist) Then
+                    If SBIS.Move(Dist) = False Then
                         Throw New Exception
                     End If
                 Else
-                    If 0 = SBIS.MoveAbs(Dist) Then
+                    If SBIS.MoveAbs(Dist) = False Then
                         Throw New Exception
                     End If
                 End If
             Else
                 ' Any mode other than Relative, Absolute or Jog(+) jogs in the minus direction.
                 If RadioButton_Jog_P.Checked Then
-                    If 0 = SBIS.JOG(True) Then
+                    If SBIS.JOG(True) = False Then
                         Throw New Exception
                     End If
                 Else
-                    If 0 = SBIS.JOG(False) Then
+                    If SBIS.JOG(False) = False Then
                         Throw New Exception
                     End If
                 End If
