@@ -94,8 +94,8 @@ namespace ZENVOVIK
 		{
 			int i;
 			int j;
-			string[] tmpData;
-			string RtnStr = "";
+			string[] Speeds;
+			string SpeedText = "";
 			
 			try
 			{
@@ -106,44 +106,44 @@ namespace ZENVOVIK
 				
 				// Axis 1 panel is enabled only when AxisCount is 0, 3, 4 or 6. Nothing here
 				// disables it again.
-				if (!(Module1.AxisCount != 0 && Module1.AxisCount != 3 && Module1.AxisCount != 4) || Module1.AxisCount == 6)
+				if (Module1.AxisCount == 0 || Module1.AxisCount == 3 || Module1.AxisCount == 4 || Module1.AxisCount == 6)
 				{
 					Module1.pCheckBoxEnable[0].Enabled = true;
 					GroupBox_0.Enabled = true;
 				}
 				
 				// Axis 2 panel is enabled when AxisCount is 1, 3, 5 or 6.
-				if (!(Module1.AxisCount != 1 && Module1.AxisCount != 3 && Module1.AxisCount != 5) || Module1.AxisCount == 6)
+				if (Module1.AxisCount == 1 || Module1.AxisCount == 3 || Module1.AxisCount == 5 || Module1.AxisCount == 6)
 				{
 					Module1.pCheckBoxEnable[1].Enabled = true;
 					GroupBox_1.Enabled = true;
 				}
 				
 				// Axis 3 panel is enabled when AxisCount is 2, 4, 5 or 6.
-				if (!(Module1.AxisCount != 2 && Module1.AxisCount != 4 && Module1.AxisCount != 5) || Module1.AxisCount == 6)
+				if (Module1.AxisCount == 2 || Module1.AxisCount == 4 || Module1.AxisCount == 5 || Module1.AxisCount == 6)
 				{
 					Module1.pCheckBoxEnable[2].Enabled = true;
 					GroupBox_2.Enabled = true;
 				}
 				
-				if (SHRC.Get_Speed(ref RtnStr) == false) throw new Exception(); //ユーザー定義の例外を発生させる(Catchへジャンプ)
+				if (SHRC.Get_Speed(ref SpeedText) == false) throw new Exception(); //ユーザー定義の例外を発生させる(Catchへジャンプ)
 				
 				// The reply holds three fields per axis in S, F, R order, so nine fields are
 				// needed. For example, "2000,20000,200,..." gives axis 1 the label
 				// "S2000F20000R200". Fewer fields throw, and the catch shows "Error" even though
 				// Connect succeeded.
-				tmpData = RtnStr.Split(',');
+				Speeds = SpeedText.Split(',');
 				for (i = 0; i <= 2; i++)
 				{
 					j = i * 3;
 					// An empty S field leaves that axis's speed label showing its previous text.
-					if (tmpData[j] == "")
+					if (Speeds[j] == "")
 					{
 						//スピードの取得に失敗した場合は入力させない
 					}
 					else
 					{
-						Module1.pLabel_speed[i].Text = "S" + tmpData[j] + "F" + tmpData[j + 1] + "R" + tmpData[j + 2];
+						Module1.pLabel_speed[i].Text = "S" + Speeds[j] + "F" + Speeds[j + 1] + "R" + Speeds[j + 2];
 					}
 				}
 				SHRC.Wait_Ready();

@@ -75,7 +75,7 @@ namespace ZENVOVIK
         {
             try { SerialPort1.Close(); }
             catch { return false; }
-            return true; ;
+            return true;
         }
 
         public bool GetAxisCnt()
