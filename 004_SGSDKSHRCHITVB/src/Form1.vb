@@ -58,23 +58,23 @@ Public Class Form1
             End If
 
             '-------------------------------------------------------
-            Dim Ss As String = ""
-            If (SHRC.GetSpeed(Ss) = False) Then
+            Dim SpeedText As String = ""
+            If (SHRC.GetSpeed(SpeedText) = False) Then
                 Throw New System.Exception
             End If
 
             ' GetSpeed's text holds three comma-separated fields per axis in S, F, R order. It
             ' needs at least nine fields, or the indexing below raises and the catch shows Error.
-            Dim bufs() As String = Ss.Split(CChar(","))
+            Dim Speeds() As String = SpeedText.Split(","c)
 
             For i = 0 To 2
                 Dim m As Integer
-                ' For example, axis index 1 reads bufs(3), bufs(4) and bufs(5).
+                ' For example, axis index 1 reads Speeds(3), Speeds(4) and Speeds(5).
                 m = i * 3
                 ' An empty start field skips that axis, so its label keeps its earlier text.
-                If bufs(m) = "" Then
+                If Speeds(m) = "" Then
                 Else
-                    pLabel_speed(i).Text = "S" & bufs(m) & "F" & bufs(m + 1) & "R" & bufs(m + 2)
+                    pLabel_speed(i).Text = "S" & Speeds(m) & "F" & Speeds(m + 1) & "R" & Speeds(m + 2)
                 End If
             Next i
 
@@ -87,12 +87,12 @@ Public Class Form1
     Private Sub Button_SetSpeed_Click(sender As Object, e As EventArgs) Handles Button_SetSpeed.Click
 
         ' Index order S, F, R matches the speed text boxes.
-        Dim Ss(2) As String
+        Dim Speed(2) As String
         Try
-            Ss(0) = TextSpeed_S.Text
-            Ss(1) = TextSpeed_F.Text
-            Ss(2) = TextSpeed_R.Text
-            If SHRC.SetSpeed(Ss) = False Then
+            Speed(0) = TextSpeed_S.Text
+            Speed(1) = TextSpeed_F.Text
+            Speed(2) = TextSpeed_R.Text
+            If SHRC.SetSpeed(Speed) = False Then
                 Throw New System.Exception
             End If
         Catch ex As Exception
@@ -137,7 +137,7 @@ Public Class Form1
 
         Try
             If RadioButton_Rel.Checked = True Or RadioButton_Abs.Checked = True Then
-                Dim Distance() As Integer = New Integer(2) {}
+                Dim Distance(2) As Integer
                 ' CInt raises on non-numeric or out-of-range text, and then no move is sent.
                 ' Decimal text is rounded half to even, so "2.5" gives 2.
                 Distance(0) = CInt(TextBox_Dist_0.Text)

@@ -116,7 +116,7 @@ Public Class StageController
 
     Public Function Wait_Ready() As Boolean
         Dim i As Integer, j As Integer
-        Dim LPos As String = ""
+        Dim Select_Enable As String = ""
         Dim Cmd As String, Rtn As String
         Dim Rtns() As String = Nothing
 
@@ -137,11 +137,11 @@ Public Class StageController
                         ' query.
                         SerialPort1.DiscardInBuffer()
 
-                        If Not GetAxisEnable(LPos) Then
+                        If Not GetAxisEnable(Select_Enable) Then
                             Throw New Exception
                         End If
 
-                        Cmd = "L:" & LPos
+                        Cmd = "L:" & Select_Enable
                         SerialPort1.WriteLine(Cmd)
                         System.Threading.Thread.Sleep(50)
                         Rtn = SerialPort1.ReadLine()
@@ -238,15 +238,15 @@ Public Class StageController
 
     Public Function ReturnOrigin() As Boolean
         Dim Cmd As String, Rtn As String
-        Dim LPos As String = ""
+        Dim Select_Enable As String = ""
 
         Try
             If SerialPort1.IsOpen Then
-                If Not GetAxisEnable(LPos) Then
+                If Not GetAxisEnable(Select_Enable) Then
                     Throw New Exception
                 End If
 
-                Cmd = "H:" & LPos
+                Cmd = "H:" & Select_Enable
                 SerialPort1.WriteLine(Cmd)
                 System.Threading.Thread.Sleep(50)
 
@@ -270,7 +270,7 @@ Public Class StageController
 
     Public Function StopStage() As Boolean
         Dim Cmd As String, Rtn As String
-        Dim LPos As String = ""
+        Dim Select_Enable As String = ""
 
         ' Returning True here means only that a stop was requested, not that the stage has
         ' stopped.
@@ -282,11 +282,11 @@ Public Class StageController
 
         Try
             If SerialPort1.IsOpen Then
-                If Not GetAxisEnable(LPos) Then
+                If Not GetAxisEnable(Select_Enable) Then
                     Throw New Exception
                 End If
 
-                Cmd = "L:" & LPos
+                Cmd = "L:" & Select_Enable
                 SerialPort1.WriteLine(Cmd)
                 System.Threading.Thread.Sleep(50)
 
@@ -338,15 +338,15 @@ Public Class StageController
 
     Public Function ResetPosition() As Boolean
         Dim Cmd As String, Rtn As String
-        Dim LPos As String = ""
+        Dim Select_Enable As String = ""
 
         Try
             If SerialPort1.IsOpen Then
-                If Not GetAxisEnable(LPos) Then
+                If Not GetAxisEnable(Select_Enable) Then
                     Throw New Exception
                 End If
 
-                Cmd = "R:" & LPos
+                Cmd = "R:" & Select_Enable
                 SerialPort1.WriteLine(Cmd)
                 System.Threading.Thread.Sleep(50)
 
@@ -370,11 +370,11 @@ Public Class StageController
 
     Public Function JOG(Dir As Boolean) As Boolean
         Dim Cmd As String, Rtn As String, sDir As String
-        Dim LPos As String = ""
+        Dim Select_Enable As String = ""
 
         Try
             If SerialPort1.IsOpen Then
-                If Not GetAxisEnable(LPos) Then
+                If Not GetAxisEnable(Select_Enable) Then
                     Throw New Exception
                 End If
                 If Dir Then
@@ -382,12 +382,12 @@ Public Class StageController
                 Else
                     sDir = "-"
                 End If
-                ' Each "1" in LPos becomes the direction sign and each "0" is dropped, so "1,0,1"
+                ' Each "1" in Select_Enable becomes the sign and each "0" is dropped, so "1,0,1"
                 ' becomes "+,,+" for a positive jog.
-                LPos = LPos.Replace("1", sDir)
-                LPos = LPos.Replace("0", "")
+                Select_Enable = Select_Enable.Replace("1", sDir)
+                Select_Enable = Select_Enable.Replace("0", "")
 
-                Cmd = "J:" & LPos
+                Cmd = "J:" & Select_Enable
                 SerialPort1.WriteLine(Cmd)
                 System.Threading.Thread.Sleep(50)
 
@@ -411,7 +411,6 @@ Public Class StageController
 
     Public Function Move(Value() As Integer) As Boolean
         Dim i As Integer, Cmd As String, Rtn As String
-        Dim Rtns(2) As String
 
         Try
             If SerialPort1.IsOpen Then
@@ -453,7 +452,6 @@ Public Class StageController
 
     Public Function MoveAbs(Value() As Integer) As Boolean
         Dim i As Integer, Cmd As String, Rtn As String
-        Dim Rtns(2) As String
 
         Try
             If SerialPort1.IsOpen Then
