@@ -47,12 +47,12 @@ namespace SG_SDK_SHRC_SHOT_CS
                     Thread.Sleep(50);
                     
                     string st = SerialPort1.ReadLine();
-                    string[] cmd = st.Split(',');
+                    string[] fields = st.Split(',');
 
                     // The identity reply is split on commas and the second field must equal
                     // "SHRC-203"; a reply with fewer than two fields throws and is handled the
                     // same way as a wrong model.
-                    if (cmd[1] != "SHRC-203")
+                    if (fields[1] != "SHRC-203")
                         throw new Exception();
 
                     if (GetAxisCnt() == false)
@@ -143,7 +143,7 @@ namespace SG_SDK_SHRC_SHOT_CS
         {
             int i;
             string st, st2;
-            string[] cmd = null;
+            string[] fields = null;
 
             try
             {
@@ -175,14 +175,14 @@ namespace SG_SDK_SHRC_SHOT_CS
                         Thread.Sleep(50);
 
                         st2 = SerialPort1.ReadLine();
-                        cmd = st2.Split(',');
+                        fields = st2.Split(',');
                         for (i = 0; i <= 2; i++)
-                            Module1.pLabel_Position[i].Text = cmd[i];  //여기서 좌표 출력
+                            Module1.pLabel_Position[i].Text = fields[i];  //여기서 좌표 출력
                         Application.DoEvents();
 
                         // Any status reply with fewer than six fields throws here. The catch then
                         // returns false, and finally still clears both flags.
-                        st = cmd[5].Substring(0, 1).ToUpper();
+                        st = fields[5].Substring(0, 1).ToUpper();
                         if (st == "R")// Ready 확인
                             break;
                     }
@@ -565,7 +565,7 @@ namespace SG_SDK_SHRC_SHOT_CS
         public string GetBR()
         {
             string st;
-            string[] cmd = null;
+            string[] fields = null;
 
             try
             {
@@ -574,11 +574,11 @@ namespace SG_SDK_SHRC_SHOT_CS
                     SerialPort1.WriteLine("Q:");
                     Thread.Sleep(50);
                     string st3 = SerialPort1.ReadLine();
-                    cmd = st3.Split(',');
+                    fields = st3.Split(',');
                     // Returns only the first letter of the sixth status field, upper-cased, which
                     // Wait_Ready treats as ready when it is R. It returns an empty string on any
                     // failure.
-                    st = cmd[5].Substring(0, 1).ToUpper();
+                    st = fields[5].Substring(0, 1).ToUpper();
                 }
                 else
                     throw new Exception();
@@ -593,7 +593,7 @@ namespace SG_SDK_SHRC_SHOT_CS
         public string GetPosition(int Axis)
         {
             string st;
-            string[] cmd = null;
+            string[] fields = null;
 
             try
             {
@@ -603,10 +603,10 @@ namespace SG_SDK_SHRC_SHOT_CS
                     Thread.Sleep(50);
                     string st3 = SerialPort1.ReadLine();
                     
-                    cmd = st3.Split(',');
+                    fields = st3.Split(',');
                     // Axis is 1-based, so 1 to 3 select the first three comma fields. Any other
                     // value throws and gives an empty string.
-                    st = cmd[Axis - 1];
+                    st = fields[Axis - 1];
                 }
                 else
                     throw new Exception();
