@@ -18,7 +18,7 @@ Public Class Form1
     End Sub
 
     Private Sub Button_Comm_Click(sender As Object, e As EventArgs) Handles Button_Comm.Click
-        Dim sbuf As String = ""
+        Dim SpeedText As String = ""
         Try
             If SHRC.Connect = False Then Throw New System.Exception
             Label_Comm.Text = "ON"
@@ -37,33 +37,33 @@ Public Class Form1
                 GroupBox_2.Enabled = True
             End If
 
-            If SHRC.GetSpeed(sbuf) = False Then Throw New System.Exception
+            If SHRC.GetSpeed(SpeedText) = False Then Throw New System.Exception
             ' If the reply has fewer fields than the axes read, the index goes out of range and
             ' Label_Comm changes from "ON" to "Error".
-            Dim sdiv() As String = sbuf.Split(","c)
-            ' dwi moves forward only when an axis takes a field, so the comma-separated fields go
+            Dim Speeds() As String = SpeedText.Split(","c)
+            ' FieldIndex moves on only when an axis takes a field, so the comma-separated fields go
             ' to the axes in order. For example, with AxisCount 4 the reply "a,b" gives the first
             ' axis "a", skips the second and gives the third "b".
-            Dim dwi As Integer = 0
-            Dim dwk As Integer = 0
-            While dwk <= 2
-                If dwk = 0 Then
+            Dim FieldIndex As Integer = 0
+            Dim AxisIndex As Integer = 0
+            While AxisIndex <= 2
+                If AxisIndex = 0 Then
                     If Not (AxisCount = 1 OrElse AxisCount = 2 OrElse AxisCount = 5) Then
-                        pLabel_speed(dwk).Text = sdiv(dwi)
-                        dwi += 1
+                        pLabel_speed(AxisIndex).Text = Speeds(FieldIndex)
+                        FieldIndex += 1
                     End If
                 Else
-                    If dwk = 1 Then
+                    If AxisIndex = 1 Then
                         If Not (AxisCount = 0 OrElse AxisCount = 2 OrElse AxisCount = 4) Then
-                            pLabel_speed(dwk).Text = sdiv(dwi)
-                            dwi += 1
+                            pLabel_speed(AxisIndex).Text = Speeds(FieldIndex)
+                            FieldIndex += 1
                         End If
                     ElseIf Not (AxisCount = 0 OrElse AxisCount = 1 OrElse AxisCount = 3) Then
-                        pLabel_speed(dwk).Text = sdiv(dwi)
-                        dwi += 1
+                        pLabel_speed(AxisIndex).Text = Speeds(FieldIndex)
+                        FieldIndex += 1
                     End If
                 End If
-                dwk += 1
+                AxisIndex += 1
             End While
             SHRC.Wait_Ready()
         Catch ex As Exception
@@ -72,12 +72,12 @@ Public Class Form1
     End Sub
 
     Private Sub Button_SetSpeed_Click(sender As Object, e As EventArgs) Handles Button_SetSpeed.Click
-        Dim str(2) As String
+        Dim Speed(2) As String
         Try
-            str(0) = TextSpeed_S.Text
-            str(1) = TextSpeed_F.Text
-            str(2) = TextSpeed_R.Text
-            If SHRC.SetSpeed(str) = False Then Throw New System.Exception
+            Speed(0) = TextSpeed_S.Text
+            Speed(1) = TextSpeed_F.Text
+            Speed(2) = TextSpeed_R.Text
+            If SHRC.SetSpeed(Speed) = False Then Throw New System.Exception
         Catch ex As Exception
             MessageBox.Show("Error")
         End Try
@@ -112,15 +112,15 @@ Public Class Form1
             If RadioButton_Rel.Checked OrElse RadioButton_Abs.Checked Then
                 ' CInt throws on empty or non-numeric text, and on values beyond Integer, so no
                 ' move is sent. It rounds decimals to even, so "2.5" becomes 2.
-                Dim dista(2) As Integer
+                Dim Distance(2) As Integer
                 'パラメータのやりとり '(X,Y,_Z)
-                dista(0) = CInt(TextBox_Dist_0.Text)
-                dista(1) = CInt(TextBox_Dist_1.Text)
-                dista(2) = CInt(TextBox_Dist_2.Text)
+                Distance(0) = CInt(TextBox_Dist_0.Text)
+                Distance(1) = CInt(TextBox_Dist_1.Text)
+                Distance(2) = CInt(TextBox_Dist_2.Text)
                 If RadioButton_Rel.Checked Then
-                    If SHRC.Move(dista) = False Then Throw New System.Exception
+                    If SHRC.Move(Distance) = False Then Throw New System.Exception
                 Else
-                    If SHRC.MoveAbs(dista) = False Then Throw New System.Exception
+                    If SHRC.MoveAbs(Distance) = False Then Throw New System.Exception
                 End If
             Else    ' Jog Travel
                 ' Jog(-) or any other mode falls through to JOG(False).

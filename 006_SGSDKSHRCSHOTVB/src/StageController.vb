@@ -62,12 +62,12 @@ Public Class StageController
     Function GetAxisCnt() As Boolean
         Try
             If SerialPort1.IsOpen Then
-                Dim cmd As String = ""
+                Dim rt As String = ""
                 SerialPort1.WriteLine("?:AXIS")
                 Threading.Thread.Sleep(50)
-                cmd = SerialPort1.ReadLine
+                rt = SerialPort1.ReadLine
                 ' Only the first character of the reply is used, so a reply of "3" gives 3 axes.
-                AxisCount = Mid(cmd, 1, 1)
+                AxisCount = Mid(rt, 1, 1)
             Else
                 Throw New Exception
             End If
@@ -324,7 +324,7 @@ Public Class StageController
     Function Move(ByVal Value As Integer()) As Boolean
         Dim cmd As String
         Dim rt As String
-        Dim sigh(2) As String
+        Dim sign(2) As String
         Try
             If SerialPort1.IsOpen Then
                 cmd = "M:" & GetAxisEnable()
@@ -332,12 +332,12 @@ Public Class StageController
                 ' The signs are dropped from a copy, so the caller's array keeps its values.
                 Value = CType(Value.Clone(), Integer())
                 For i = 0 To 2
-                    If Value(i) < 0 Then sigh(i) = "-" Else sigh(i) = "+"
+                    If Value(i) < 0 Then sign(i) = "-" Else sign(i) = "+"
                     ' Integer.MinValue makes Math.Abs throw and the move returns False.
                     Value(i) = Math.Abs(Value(i))
                     ' Disabled axes are left out: {-500, 200, 0} with only axes 1 and 2 enabled
                     ' gives "-P500+P200".
-                    If pCheckBoxEnable(i).Checked Then rt &= sigh(i) & "P" & Value(i).ToString
+                    If pCheckBoxEnable(i).Checked Then rt &= sign(i) & "P" & Value(i).ToString
                 Next
                 cmd &= rt
                 SerialPort1.WriteLine(cmd)
@@ -366,16 +366,16 @@ Public Class StageController
     Function MoveAbs(ByVal Value As Integer()) As Boolean
         Dim cmd As String
         Dim rt As String
-        Dim sigh(2) As String
+        Dim sign(2) As String
         Try
             If SerialPort1.IsOpen Then
                 cmd = "A:" & GetAxisEnable()
                 rt = ""
                 Value = CType(Value.Clone(), Integer())
                 For i = 0 To 2
-                    If Value(i) < 0 Then sigh(i) = "-" Else sigh(i) = "+"
+                    If Value(i) < 0 Then sign(i) = "-" Else sign(i) = "+"
                     Value(i) = Math.Abs(Value(i))
-                    If pCheckBoxEnable(i).Checked Then rt &= sigh(i) & "P" & Value(i).ToString
+                    If pCheckBoxEnable(i).Checked Then rt &= sign(i) & "P" & Value(i).ToString
                 Next
                 cmd &= rt
                 SerialPort1.WriteLine(cmd)
