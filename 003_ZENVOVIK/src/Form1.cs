@@ -126,7 +126,7 @@ namespace ZENVOVIK
 					GroupBox_2.Enabled = true;
 				}
 				
-				if (SHRC.Get_Speed(ref SpeedText) == false) throw new Exception(); //ユーザー定義の例外を発生させる(Catchへジャンプ)
+				if (SHRC.GetSpeed(ref SpeedText) == false) throw new Exception(); //ユーザー定義の例外を発生させる(Catchへジャンプ)
 				
 				// The reply holds three fields per axis in S, F, R order, so nine fields are
 				// needed. For example, "2000,20000,200,..." gives axis 1 the label

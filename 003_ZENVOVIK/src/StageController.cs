@@ -107,7 +107,7 @@ namespace ZENVOVIK
             return true;
         }
 
-        public bool Get_Speed(ref string Speed)
+        public bool GetSpeed(ref string Speed)
         {
             try
             {
